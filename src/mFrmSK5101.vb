@@ -301,7 +301,7 @@ Partial Public Class mFrmSK5101
 
             .CntHP.mcntHP_Init()
             .CntHP.mcntHP_NAME(0) = gHeaderTitle
-            .CntHP.mcntHP_NAME(1) = gstrName
+            .CntHP.mcntHP_NAME(1) = gstrIni名称
             .CntHP.mcntHP_NAME(2) = gstrVER
             .CntHP.mcntHP_NAME(3) = "店舗番号:"
             ' "####0" drops leading zeros but keeps at least one digit, e.g. 7 becomes "7" and 0
