@@ -238,6 +238,7 @@ Partial Public Class mFrmSK5101
             mdecRec_Cnt = 0
             gdtbMain.Clear()
             gdtbHINBAN.Clear()
+            gdtbTotal.Clear()
             gdecTotal_Urkei = 0
 
             '正TBLの作成

@@ -12,7 +12,11 @@ Imports System.Threading
 Public Module AppDriver
 
     Public Main As mFrmSK5101
+    ''' <summary>The radio choices, base date and rank as the screen first showed them.</summary>
+    Public StartEntries As String
     Public Messages As New List(Of String)
+    ''' <summary>What Run does with a dialog when the test gives no answer of its own; Nothing cancels it.</summary>
+    Public Answer As Action(Of Form)
 
     Public Sub Start()
         If Main IsNot Nothing Then Exit Sub
@@ -26,7 +30,23 @@ Public Module AppDriver
         Dim dlg As Form = WaitForm(Function(f) TypeOf f Is Frmプリント範囲.mFrm店舗選択)
         dlg.Invoke(Sub() Tick(dlg, True))
         WaitFor(Function() gFrmプリント範囲.Visible AndAlso Not gFrm_Open(GetType(Frmプリント範囲.mFrm店舗選択)))
+        With gFrmプリント範囲
+            StartEntries = String.Join(" ", .rbn1_1.Checked, .rbn2_1.Checked, .rbn3_2.Checked, .txt日付From.Text, .txtレポートFrom.Text)
+        End With
+        Run(AddressOf gFrmプリント範囲.Sub部門自由選択, Sub(f) Tick(f, True))
     End Sub
+
+    ''' <summary>Enters the base date, the three radio choices and the rank, then gathers as the output keys do.</summary>
+    Public Function Gather(ByVal strDate As String, ByVal intRbn1 As Integer, ByVal intRbn2 As Integer, ByVal intRbn3 As Integer, ByVal strRank As String) As Boolean
+        Run(Sub()
+                gFrmプリント範囲.txt日付From.Text = strDate
+                gFrmプリント範囲.txtレポートFrom.Text = strRank
+                For Each strName As String In {"rbn1_" & intRbn1, "rbn2_" & intRbn2, "rbn3_" & intRbn3}
+                    CallByName(gFrmプリント範囲, strName, CallType.Get).Checked = True
+                Next
+            End Sub)
+        Return CBool(Invoke("Fncデータ取得実行"))
+    End Function
 
     Private Function gFrm_Open(ByVal t As Type) As Boolean
         Return OpenForms().Any(Function(f) t.IsInstanceOfType(f) AndAlso f.Visible)
@@ -70,6 +90,7 @@ Public Module AppDriver
     ''' <summary>Runs act on the UI thread; message boxes are closed and kept, other dialogs go to answer.</summary>
     Public Sub Run(ByVal act As Action, Optional ByVal answer As Action(Of Form) = Nothing)
         Dim ar As IAsyncResult = gFrmプリント範囲.BeginInvoke(act)
+        answer = If(answer, AppDriver.Answer)
         Dim done As New HashSet(Of Form)
         Do Until ar.IsCompleted
             For Each f As Form In OpenForms()

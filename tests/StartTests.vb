@@ -16,9 +16,7 @@ Public Class StartTests
             Assert.Equal({"新アイテム別ベスト品番", "渋谷店", "Ver 1.0.0.0", "店舗番号:", "1", "端末番号:", "1", "担当者:", "00001"}, .CntHP.mcntHP_NAME.Take(9))
             Assert.Equal({True, True, True, True, True, True, False, False, True, True}, {1, 3, 5, 6, 7, 8, 9, 12, 13, 17}.Select(Function(i) .CntFP.mcntFPintF_FUNC(i)))
             Assert.Equal({"表示順１", "売上期間", "表示順２"}, { .gbox_rbn_1.Text, .gbox_rbn_2.Text, .gbox_rbn_3.Text})
-            Assert.True(.rbn1_1.Checked And .rbn2_1.Checked And .rbn3_2.Checked)
-            Assert.Equal("999", .txtレポートFrom.Text)
-            Assert.Equal(Format(gobjCommDB.mintSYSDATE, "0000/00/00"), .txt日付From.Text)
+            Assert.Equal("True True True " & Format(gintSTART_Date, "0000/00/00") & " 999", AppDriver.StartEntries)
             Assert.Equal("渋谷店、新宿店、横浜店、東京倉庫", .lbl店舗NmFrom.Text)
         End With
         Assert.Equal(3, gint期首)

@@ -2,7 +2,8 @@
 ' describe on the stand-in database (no window is shown) and fills gudtOutTable_1 with the columns
 ' its callers read: the product list (gPara明細(15)), the stock per store on a date (gPara取得(10)), or
 ' else the purchases and sales over the dates. Index hints pass as comments. The grouping numbers
-' (intGroup, intTotal41) and the other switches are taken as given and not used.
+' (intGroup, intTotal41) and the other switches are taken as given and not used, but for gblnTanaJanFlag,
+' which keeps to the products of this terminal's stock-count work rows.
 Namespace Frm集計明細
 
     Public Structure udtPara基本
@@ -42,6 +43,8 @@ Namespace Frm集計明細
         Public gudtOutTable_1 As New DataTable
 
         Private mcmd As OracleCommand
+        ''' <summary>The parameters of the last product condition (mstrSQL_Where), for the work rows.</summary>
+        Friend Shared mdicSQL_Para As New Dictionary(Of String, Object)
 
         Public Sub New()
             subPara_new()
@@ -77,19 +80,28 @@ Namespace Frm集計明細
             Dim strSQL As String
             Dim strTenpo As String
             Dim strDate As String = ""
-            mcmd = New OracleCommand With {.Connection = gcnnMate}
-            mcmd.Parameters("k") = CInt(clsCommDB.mclsCommDB.mobjStart.Xml初期設定.Xml会社)
-
-            mstrSQL_Where = "s.kaisya = :k" & fncWhere("s.bumon", 6, mblnBumonFree, mudtBUMON_SET) &
-                fncWhere("s.siire", 7, mblnSiireFree, mudtSIIRE_SET) & fncWhere("s.maker", 8, mblnMakerFree, mudtMAKER_SET) &
-                fncWhere("s.kiset", 29, mblnKisetuFree, mudtKISETU_SET) & fncWhere("s.sdate", 35, False, Nothing)
+            Dim strWhere As String
+            With clsCommDB.mclsCommDB.mobjStart.Xml初期設定
+                mcmd = New OracleCommand With {.Connection = gcnnMate}
+                mcmd.Parameters("k") = CInt(.Xml会社)
+                mstrSQL_Where = "s.kaisya = :k" & fncWhere("s.bumon", 6, mblnBumonFree, mudtBUMON_SET) &
+                    fncWhere("s.siire", 7, mblnSiireFree, mudtSIIRE_SET) & fncWhere("s.maker", 8, mblnMakerFree, mudtMAKER_SET) &
+                    fncWhere("s.kiset", 29, mblnKisetuFree, mudtKISETU_SET) & fncWhere("s.sdate", 35, False, Nothing)
+                mdicSQL_Para = New Dictionary(Of String, Object)(mcmd.Parameters)
+                strWhere = mstrSQL_Where
+                If gblnTanaJanFlag Then
+                    mcmd.Parameters("wt") = CInt(.Xml店舗)
+                    mcmd.Parameters("wn") = CInt(.Xml端末)
+                    strWhere &= " AND (s.maker, s.hinban) IN (SELECT maker, hinban FROM tanakan_wk WHERE kaisya = :k AND tenpo = :wt AND tnmtno = :wn)"
+                End If
+            End With
             strTenpo = fncWhere("tenpo", 3, mblnTenpoFree, mudtTENPO_SET)
 
             If gPara明細(15).blnGetFlag Then
                 '商品一覧
                 strSQL = "SELECT " & gParaヒント(0).strHinto & " s.bumon AS TENPOJAN_KOSU, s.maker AS TENPOJAN_COUNT, s.hinban AS TENPOJAN_HINBAN, " &
                          "s.name AS TENPOJAN_NAME, s.gedai AS TENPOJAN_URKEI, s.jodai AS TENPOJAN_DKEI, s.sdate AS TENPOJAN_UKEI_S " &
-                         "FROM syohn s WHERE " & mstrSQL_Where & " ORDER BY s.bumon, s.maker, s.hinban"
+                         "FROM syohn s WHERE " & strWhere & " ORDER BY s.bumon, s.maker, s.hinban"
             ElseIf gPara取得(10).blnGetFlag Then
                 '店舗別在庫：その日以前の最後の棚卸数にその後の移動数を足す
                 mcmd.Parameters("d") = gPara基本(1).lngTo
@@ -100,7 +112,7 @@ Namespace Frm集計明細
                          "WHERE i.kaisya = :k AND i.date <= :d AND i.date > COALESCE(n.date, 0)" & strTenpo.Replace("tenpo", "i.tenpo") & ") " &
                          "SELECT st.tenpo AS GTENPO, s.bumon AS GBUMON, s.maker AS GMAKER, s.hinban AS GHINBAN, " &
                          "SUM(st.kosu) AS TOT1_KOSU, SUM(st.kosu) * s.jodai AS TOT1_UKEI " &
-                         "FROM st JOIN syohn s ON s.maker = st.maker AND s.hinban = st.hinban WHERE " & mstrSQL_Where &
+                         "FROM st JOIN syohn s ON s.maker = st.maker AND s.hinban = st.hinban WHERE " & strWhere &
                          " GROUP BY st.tenpo, s.bumon, s.maker, s.hinban, s.jodai ORDER BY 1, 2, 3, 4"
             Else
                 '期間の仕入・売上
@@ -119,7 +131,7 @@ Namespace Frm集計明細
                          "COALESCE(u.kosu, 0) AS URIALL_KOSU, COALESCE(u.kosu, 0) * s.gedai AS URIALL_DKEI, COALESCE(u.kosu, 0) * s.jodai AS URIALL_UKEI, " &
                          "COALESCE(u.urkei, 0) AS URIALL_URKEI, COALESCE(u.nebik, 0) AS URI_N_UNEBIK " &
                          "FROM syohn s LEFT JOIN u ON u.maker = s.maker AND u.hinban = s.hinban LEFT JOIN r ON r.maker = s.maker AND r.hinban = s.hinban " &
-                         "WHERE " & mstrSQL_Where & " AND (u.hinban IS NOT NULL OR r.hinban IS NOT NULL) ORDER BY 1, 2, 3"
+                         "WHERE " & strWhere & " AND (u.hinban IS NOT NULL OR r.hinban IS NOT NULL) ORDER BY 1, 2, 3"
             End If
 
             Try

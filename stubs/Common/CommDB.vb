@@ -358,7 +358,7 @@ Namespace cls日付管理
 End Namespace
 
 Namespace clsTANAKAN_SUB
-    ''' <summary>The stock-count work tables of a company, store and terminal.</summary>
+    ''' <summary>The stock-count work rows (products) of a company, store and terminal.</summary>
     Public Class mclsTANAKAN_SUB
         Public mintKAISYA, mintTENPO, mintTNMTNO As Integer
 
@@ -380,13 +380,16 @@ Namespace clsTANAKAN_SUB
             End Try
         End Function
 
-        ''' <summary>Records the product condition of this run; blnClear first empties this terminal's work rows.</summary>
+        ''' <summary>Writes the products that the aggregation's last product condition (strSQL_Where, with its
+        ''' parameters) selects as this terminal's work rows; blnClear first empties them.</summary>
         Public Function fncTANAKAN_集計明細_SET(ByVal strSQL_Where As String, ByVal blnClear As Boolean) As Boolean
-            If blnClear Then
-                If Not fncExec("DELETE FROM tanakan_jkn WHERE kaisya = :k AND tenpo = :t AND tnmtno = :n") Then Return False
-                If Not fncExec("DELETE FROM tanakan_wk WHERE kaisya = :k AND tenpo = :t AND tnmtno = :n") Then Return False
-            End If
-            Return fncExec("INSERT INTO tanakan_jkn VALUES (:k, :t, :n, :w)", "w", strSQL_Where)
+            If blnClear AndAlso Not fncExec("DELETE FROM tanakan_wk WHERE kaisya = :k AND tenpo = :t AND tnmtno = :n") Then Return False
+            Dim para As New List(Of Object)
+            For Each p As KeyValuePair(Of String, Object) In Frm集計明細.mFrm集計明細.mdicSQL_Para
+                para.AddRange({"w" & p.Key, p.Value})
+            Next
+            Return fncExec("INSERT INTO tanakan_wk SELECT :k, :t, :n, s.bumon, s.maker, s.hinban, s.name, s.jodai, s.gedai, s.sdate FROM syohn s WHERE " &
+                           strSQL_Where.Replace(":", ":w"), para.ToArray)
         End Function
 
         ''' <summary>Writes the products of the product list (TENPOJAN_...) as this terminal's work rows.</summary>

@@ -26,6 +26,5 @@ CREATE INDEX zaitz_idx_4 ON zaitz (kaisya, tenpo, maker, hinban, date);
 CREATE INDEX idotz_idx_4 ON idotz (kaisya, tenpo, maker, hinban, date);
 CREATE TABLE msg    (no1 int, no2 int, text text NOT NULL, PRIMARY KEY (no1, no2));
 CREATE SEQUENCE print_seq;
--- work tables of the stock-count (TANAKAN) steps, per company, store and terminal
-CREATE TABLE tanakan_jkn (kaisya int, tenpo int, tnmtno int, sql_where text);
+-- work rows of the stock-count (TANAKAN) steps: the products of a run, per company, store and terminal
 CREATE TABLE tanakan_wk  (kaisya int, tenpo int, tnmtno int, bumon int, maker int, hinban text, name text, jodai int, gedai int, sdate int);

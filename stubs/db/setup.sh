@@ -5,7 +5,7 @@ set -e
 cd "$(dirname "$0")"
 asuser() { if [ "$(id -un)" = postgres ]; then "$@"; else runuser -u postgres -- "$@"; fi; }
 asuser psql -q -v ON_ERROR_STOP=1 -d postgres <<'SQL'
-DROP DATABASE IF EXISTS sk5101;
+DROP DATABASE IF EXISTS sk5101 WITH (FORCE);
 DO $$ BEGIN CREATE ROLE sk5101 LOGIN PASSWORD 'sk5101'; EXCEPTION WHEN duplicate_object THEN NULL; END $$;
 CREATE DATABASE sk5101 OWNER sk5101 ENCODING 'UTF8' TEMPLATE template0;
 SQL
