@@ -101,7 +101,14 @@ Public Module ModSK5101_Main
 
     Public Sub Main()
         Application.EnableVisualStyles()
-        Application.Run(New mFrmSK5101)
+        ' The designer disables this placeholder form, and under Mono a disabled form ignores Close,
+        ' and Application.Run goes on when its form closes while a modal screen is up. So the form is
+        ' enabled and shown modally, which ends when it closes; the modal print-range screen it shows
+        ' takes the input all the same.
+        Using frm As New mFrmSK5101
+            frm.Enabled = True
+            frm.ShowDialog()
+        End Using
     End Sub
 
 End Module

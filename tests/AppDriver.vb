@@ -20,14 +20,12 @@ Public Module AppDriver
 
     Public Sub Start()
         If Main IsNot Nothing Then Exit Sub
-        Dim th As New Thread(Sub()
-                                 Main = New mFrmSK5101
-                                 Application.Run(Main)
-                             End Sub)
+        Dim th As New Thread(AddressOf ModSK5101_Main.Main)
         th.SetApartmentState(ApartmentState.STA)
         th.IsBackground = True
         th.Start()
         Dim dlg As Form = WaitForm(Function(f) TypeOf f Is Frmプリント範囲.mFrm店舗選択)
+        Main = OpenForms().OfType(Of mFrmSK5101).First
         dlg.Invoke(Sub() Tick(dlg, True))
         WaitFor(Function() gFrmプリント範囲.Visible AndAlso Not gFrm_Open(GetType(Frmプリント範囲.mFrm店舗選択)))
         With gFrmプリント範囲
