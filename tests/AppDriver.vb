@@ -87,12 +87,13 @@ Public Module AppDriver
 
     ''' <summary>Runs act on the UI thread; message boxes are closed and kept, other dialogs go to answer.</summary>
     Public Sub Run(ByVal act As Action, Optional ByVal answer As Action(Of Form) = Nothing)
-        Dim ar As IAsyncResult = gFrmプリント範囲.BeginInvoke(act)
+        Dim frm As Form = gFrmプリント範囲
+        Dim ar As IAsyncResult = frm.BeginInvoke(act)
         answer = If(answer, AppDriver.Answer)
         Dim done As New HashSet(Of Form)
         Do Until ar.IsCompleted
             For Each f As Form In OpenForms()
-                If f Is gFrmプリント範囲 Or f Is Main Or Not f.Visible Or done.Contains(f) Then Continue For
+                If f Is frm Or f Is Main Or Not f.Visible Or done.Contains(f) Then Continue For
                 done.Add(f)
                 Dim text As FieldInfo = f.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
                 If text IsNot Nothing Then
@@ -106,7 +107,7 @@ Public Module AppDriver
             Next
             Thread.Sleep(50)
         Loop
-        gFrmプリント範囲.EndInvoke(ar)
+        frm.EndInvoke(ar)
     End Sub
 
     ''' <summary>Calls one of mFrmSK5101's own (private) procedures on the UI thread.</summary>
