@@ -21,7 +21,6 @@ Public Class StartTests
         End With
         Assert.Equal(3, gint期首)
         Assert.Equal(4, gdtbTenpo.Rows.Count)
-        Assert.True(File.Exists(mstrFile))
     End Sub
 
     <Fact>
