@@ -244,6 +244,9 @@ Partial Public Class mFrmSK5101
 
         '初期処理フォーマットデータをセット
         subXml_画面定義_Read()
+        ' A broken definition closes the form, and under Mono FormClosed then runs at once and
+        ' releases the shared objects, so the start goes no further.
+        If gobjCommDB Is Nothing Then Exit Sub
 
         ''--ADD END 2018/09/12
 
@@ -268,6 +271,7 @@ Partial Public Class mFrmSK5101
     Private Sub FrmSK5101_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         Dim i As Integer
         '表示処理------------------------------------------------------------------
+        If gFrmプリント範囲 Is Nothing Then Exit Sub
 
         With gFrmプリント範囲
             'Event 
