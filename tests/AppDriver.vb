@@ -113,8 +113,13 @@ Public Module AppDriver
     ''' <summary>Calls one of mFrmSK5101's own (private) procedures on the UI thread.</summary>
     Public Function Invoke(ByVal strName As String, ParamArray args() As Object) As Object
         Dim result As Object = Nothing
-        Run(Sub() result = GetType(mFrmSK5101).GetMethod(strName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(Main, args))
+        Run(Sub() result = CallOn(Main, strName, args))
         Return result
+    End Function
+
+    ''' <summary>Calls a (private) procedure of an object on the calling thread.</summary>
+    Public Function CallOn(ByVal objTarget As Object, ByVal strName As String, ParamArray args() As Object) As Object
+        Return objTarget.GetType.GetMethod(strName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(objTarget, args)
     End Function
 
     Public Sub SetField(ByVal objTarget As Object, ByVal strName As String, ByVal value As Object)

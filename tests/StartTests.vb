@@ -29,19 +29,19 @@ Public Class StartTests
         File.Delete(mstrFile)
         AppDriver.Run(Sub() frm = New mFrmSK5101)
         gudt項目Data(6).mintFlag = 0
-        AppDriver.Run(Sub() GetType(mFrmSK5101).GetMethod("subXml_画面定義_Read", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm, Nothing))
+        AppDriver.Run(Sub() AppDriver.CallOn(frm, "subXml_画面定義_Read"))
         Assert.True(File.Exists(mstrFile))
         Assert.Equal(10, gudt項目Data(6).mintFlag)
 
         File.WriteAllText(mstrFile, File.ReadAllText(mstrFile, Text.Encoding.GetEncoding("Shift_JIS")).Replace("順位:", "表示順位:"), Text.Encoding.GetEncoding("Shift_JIS"))
-        AppDriver.Run(Sub() GetType(mFrmSK5101).GetMethod("subXml_画面定義_Read", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm, Nothing))
+        AppDriver.Run(Sub() AppDriver.CallOn(frm, "subXml_画面定義_Read"))
         With gudt項目Data(14)
             Assert.Equal({"表示順位:", "1", "1", "999", "999"}, { .mstrName.Trim, CStr(.mintFlag), CStr(.mintTabStop), CStr(.mlngInitFrom), CStr(.mlngInitTo)})
         End With
         Assert.Equal({"売上期間", "日次", "週", "月次"}, {gudtラジオボックス項目Data(2).mstrGbxNm, gudtラジオボックス項目Data(2).mstrchkNm1, gudtラジオボックス項目Data(2).mstrchkNm2, gudtラジオボックス項目Data(2).mstrchkNm3})
         Assert.Equal({"総順", "構成比", "当週売金　　"}, {gudt帳票ヘッダー項目Data(1).mstrHeaderNm1, gudt帳票ヘッダー項目Data(2).mstrHeaderNm14, gudt帳票ヘッダー項目Data(4).mstrHeaderNm1})
         File.Delete(mstrFile)
-        AppDriver.Run(Sub() GetType(mFrmSK5101).GetMethod("subXml_画面定義_Read", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm, Nothing))
+        AppDriver.Run(Sub() AppDriver.CallOn(frm, "subXml_画面定義_Read"))
     End Sub
 
     <Fact>
@@ -52,7 +52,7 @@ Public Class StartTests
         Try
             AppDriver.Run(Sub()
                               frm = New mFrmSK5101
-                              GetType(mFrmSK5101).GetMethod("subXml_画面定義_Read", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm, Nothing)
+                              AppDriver.CallOn(frm, "subXml_画面定義_Read")
                           End Sub)
         Finally
             File.Delete(mstrFile)

@@ -172,7 +172,12 @@ Namespace clsMaster
 
         ''' <summary>The name of code intCd in this master, "" when there is none.</summary>
         Public Function fnc名称_Get(ByVal intCd As Integer) As String
-            Dim dtb As DataTable = clsCommDB.mclsCommDB.fncQuery(mcnnMate, "SELECT name FROM " & mstrTable & " WHERE kaisya = :k AND cd = :cd", "k", mintKAISYA, "cd", intCd)
+            Return fnc名称_Get(mcnnMate, mstrTable, mintKAISYA, intCd)
+        End Function
+
+        ''' <summary>The name of code lngCd in master table strTable of the company, "" when there is none.</summary>
+        Friend Shared Function fnc名称_Get(ByVal cnn As OracleConnection, ByVal strTable As String, ByVal intKaisya As Integer, ByVal lngCd As Long) As String
+            Dim dtb As DataTable = clsCommDB.mclsCommDB.fncQuery(cnn, "SELECT name FROM " & strTable & " WHERE kaisya = :k AND cd = :cd", "k", intKaisya, "cd", lngCd)
             Return If(dtb.Rows.Count = 0, "", CStr(dtb.Rows(0)("name")))
         End Function
     End Class

@@ -239,12 +239,8 @@ Namespace Frmプリント範囲
         Private Sub subName_Set(ByVal i As Integer)
             If mstrMaster(i) = "" Or mcnnMate Is Nothing Then Exit Sub
             For Each pair As Control() In {New Control() {mtxtFrom(i), mlblNmFrom(i)}, New Control() {mtxtTo(i), mlblNmTo(i)}}
-                Dim dtb As DataTable = Nothing
-                If IsNumeric(pair(0).Text) Then
-                    dtb = clsCommDB.mclsCommDB.fncQuery(mcnnMate, "SELECT name FROM " & mstrMaster(i) & " WHERE kaisya = :k AND cd = :cd",
-                                                         "k", CInt(clsCommDB.mclsCommDB.mobjStart.Xml初期設定.Xml会社), "cd", CLng(pair(0).Text))
-                End If
-                pair(1).Text = If(dtb Is Nothing OrElse dtb.Rows.Count = 0, "", CStr(dtb.Rows(0)("name")))
+                pair(1).Text = If(IsNumeric(pair(0).Text), clsMaster.mclsMaster.fnc名称_Get(mcnnMate, mstrMaster(i),
+                                  CInt(clsCommDB.mclsCommDB.mobjStart.Xml初期設定.Xml会社), CLng(pair(0).Text)), "")
             Next
         End Sub
 
