@@ -470,6 +470,7 @@ Partial Public Class mFrmSK5101
                     MsgBox(.mstrMsg_1, MsgBoxStyle.OkOnly)
                 End If
             End With
+            rtncode = False
         End If
 
         Return rtncode

@@ -56,7 +56,7 @@ Partial Public Class mFrmSK5101
     Private Sub gFrmプリント範囲_Out(ByVal e As Integer)
 
         ' One preview form per call. Only one branch runs, and it shows the form at most once and
-        ' then drops the reference.
+        ' then disposes of it.
         Dim RptThisFrm As mFrmRptPrint = New mFrmRptPrint       'プレビュー表示画面
         Dim intPdfFlag As Integer
         '---------- *** 設定ボタン押下時処理 *** ------------------------------
@@ -100,6 +100,7 @@ Partial Public Class mFrmSK5101
                     ' (2) and PDF (3). It must be set before ShowDialog.
                     gintPrintType = 1
                     RptThisFrm.ShowDialog()
+                    RptThisFrm.Dispose()
                     RptThisFrm = Nothing
 
                 Case CntFPClass.mcFPlzh圧縮
@@ -120,6 +121,7 @@ Partial Public Class mFrmSK5101
                     End With
 
                     RptThisFrm.ShowDialog()
+                    RptThisFrm.Dispose()
                     RptThisFrm = Nothing
 
                     With gobjCommDB
@@ -149,6 +151,7 @@ Partial Public Class mFrmSK5101
                         If intPdfFlag = 0 Then
                             gintPrintType = 3
                             RptThisFrm.ShowDialog()
+                            RptThisFrm.Dispose()
                             RptThisFrm = Nothing
                         End If
                     End If
@@ -298,10 +301,9 @@ Partial Public Class mFrmSK5101
 
         Fnc順位_input_Check = True
         With gFrmプリント範囲
-            ' The box must hold a number, because CLng of empty or non-numeric text throws instead
-            ' of showing the message. Only a value that converts to 0 is rejected, so "0.4" fails
-            ' and negative ranks pass.
-            If CLng(.txtレポートFrom.Text) = 0 Then
+            ' Empty or non-numeric text counts as 0 through Val. Only a value that converts to 0
+            ' is rejected, so "0.4" fails and negative ranks pass.
+            If CLng(Val(.txtレポートFrom.Text)) = 0 Then
                 MsgBox("順位が入力されていません。")
                 .txtレポートFrom.SelectAll()
                 .txtレポートFrom.Focus()

@@ -520,7 +520,7 @@ SUB_EXIT:
 
         Catch ex As Exception
             myerror = ex
-            gobjCommDB.psbログ出力ERR(gstrPGMID, strSQL, Nothing)
+            gobjCommDB.psbログ出力ERR(gstrPGMID, strSQL, myerror)
             FncSQL_write_Exec = False
         End Try
 

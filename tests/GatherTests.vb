@@ -73,10 +73,12 @@ Public Class GatherTests
             Assert.False(Check())
             AppDriver.Run(Sub() gFrmプリント範囲.txtレポートFrom.Text = "0")
             Assert.False(Check())
+            AppDriver.Run(Sub() gFrmプリント範囲.txtレポートFrom.Text = "")
+            Assert.False(Check())
         Finally
             AppDriver.Answer = Nothing
         End Try
-        Assert.Equal({"店舗が選択されていません。", "店舗グループは一つだけです。", "部門が選択されていません。", "順位が入力されていません。"}, AppDriver.Messages)
+        Assert.Equal({"店舗が選択されていません。", "店舗グループは一つだけです。", "部門が選択されていません。", "順位が入力されていません。", "順位が入力されていません。"}, AppDriver.Messages)
         Assert.Equal({"mFrm店舗選択", "mFrm店舗選択", "mFrm部門選択"}, strReopened)
 
         AppDriver.Run(Sub() gFrmプリント範囲.txtレポートFrom.Text = "999")
