@@ -48,7 +48,7 @@ Public Class FrmSK5101_設定
             Fkey(intCnt) = CntFP.mcntFPintF_FUNC(intCnt)
         Next intCnt
 
-        CntFP.cntsubFP_Disp(1)
+        CntFP.cntsubFP_Disp(CntFPClass.mcDispFix)
 
         ' The password is asked for only once the form and its panels are on screen.
         Call sub処理開始()
@@ -57,10 +57,9 @@ Public Class FrmSK5101_設定
 
     Private Sub FrmSK5101_設定_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 
-        ' Key codes 112 to 123 are F1 to F12. Subtracting 111 gives 1 to 12, which match F終了, F中止
-        ' and F実行.
-        If e.KeyCode >= 112 And e.KeyCode <= 123 Then
-            Call CntFP.cntFkey_Down_Chk(e.KeyCode - 111)
+        ' F1 to F12 become keys 1 to 12, which match F終了, F中止 and F実行.
+        If e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F12 Then
+            Call CntFP.cntFkey_Down_Chk(e.KeyCode - Keys.F1 + 1)
         End If
 
     End Sub

@@ -288,7 +288,7 @@ Public Class RptSK5101_Out
         mintI = mintI + 1
 
         gcntFP.mcntFPintPbar(1) = mintI
-        gcntFP.cntsubFP_Disp(6)         'フォームに表示
+        gcntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)         'フォームに表示
         ' Tells the engine this call produced a record to print.
         eArgs.EOF = False
     End Sub

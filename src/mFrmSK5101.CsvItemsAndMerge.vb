@@ -30,7 +30,7 @@ Partial Public Class mFrmSK5101
                 ' An empty table writes only the title and still returns True.
                 For intLoopCnt = 0 To intRowCnt - 1
                     .CntFP.mcntFPintPbar(1) = intLoopCnt
-                    .CntFP.cntsubFP_Disp(6)
+                    .CntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)
                     rowTarget = gdtbMain.Rows(intLoopCnt)
                     strBuf = ""
                     ' Three empty leading fields keep the column positions the title line expects.

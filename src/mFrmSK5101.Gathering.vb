@@ -181,9 +181,9 @@ Partial Public Class mFrmSK5101
             ' maximum raised.
             .CntFP.mcntFPintPbar(0) = 17
             .CntFP.mcntFPintPbar(1) = 0
-            .CntFP.cntsubFP_Disp(6)
+            .CntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)
             .CntFP.mcntFPstrMsg = "データーの抽出中です。"
-            .CntFP.cntsubFP_Disp(5)
+            .CntFP.cntsubFP_Disp(CntFPClass.mcDispMsg)
             .CntFP.Refresh()
             gintRbn1_Type = 0
             If .rbn1_1.Checked Then
@@ -244,7 +244,7 @@ Partial Public Class mFrmSK5101
             '正TBLの作成
             If Fncデータ取得実行 = True Then
                 .CntFP.mcntFPintPbar(1) = 1
-                .CntFP.cntsubFP_Disp(6)
+                .CntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)
                 If FncTANAKAN_Data_Set() = False Then
                     Fncデータ取得実行 = False
                 End If
@@ -253,7 +253,7 @@ Partial Public Class mFrmSK5101
             '棚卸テーブルからデータを取得し、商品台帳レイアウトＴＢＬに設定
             If Fncデータ取得実行 = True Then
                 .CntFP.mcntFPintPbar(1) = 2
-                .CntFP.cntsubFP_Disp(6)
+                .CntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)
 
 
                 ' The index is rebuilt only when the product count exceeds 10000. At 10000 or
@@ -266,7 +266,7 @@ Partial Public Class mFrmSK5101
             '部門仕入売上集計
             If Fncデータ取得実行 = True Then
                 .CntFP.mcntFPintPbar(1) = 3
-                .CntFP.cntsubFP_Disp(6)
+                .CntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)
                 If Fnc部門仕入売上_Get() = False Then
                     Fncデータ取得実行 = False
                 End If
@@ -274,7 +274,7 @@ Partial Public Class mFrmSK5101
             'dtbMain処理
             If Fncデータ取得実行 = True Then
                 .CntFP.mcntFPintPbar(1) = 4
-                .CntFP.cntsubFP_Disp(6)
+                .CntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)
                 If FncdtbMAIN_Syori() = False Then
                     Fncデータ取得実行 = False
                 End If
@@ -282,7 +282,7 @@ Partial Public Class mFrmSK5101
             '棚卸情報の作成
             If Fncデータ取得実行 = True Then
                 .CntFP.mcntFPintPbar(1) = 5
-                .CntFP.cntsubFP_Disp(6)
+                .CntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)
 
                 ' This must run after FncdtbMAIN_Syori, because it keeps only the work rows that
                 ' already have a main row.
@@ -291,7 +291,7 @@ Partial Public Class mFrmSK5101
 
             If Fncデータ取得実行 = True Then
                 .CntFP.mcntFPintPbar(1) = 6
-                .CntFP.cntsubFP_Disp(6)
+                .CntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)
                 If Fnc部門在庫_Get() = False Then
                     Fncデータ取得実行 = False
                 End If
@@ -299,7 +299,7 @@ Partial Public Class mFrmSK5101
 
             If Fncデータ取得実行 = True Then
                 .CntFP.mcntFPintPbar(1) = 7
-                .CntFP.cntsubFP_Disp(6)
+                .CntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)
                 ' Weeks 3, 2, 1 and 0 are gathered in that order, then week 0 again with True.
                 ' Together they fill the four weekly columns and the extra HW columns.
                 If Fnc週売上_Get(3, False) = False Then
@@ -309,7 +309,7 @@ Partial Public Class mFrmSK5101
 
             If Fncデータ取得実行 = True Then
                 .CntFP.mcntFPintPbar(1) = 8
-                .CntFP.cntsubFP_Disp(6)
+                .CntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)
                 If Fnc週売上_Get(2, False) = False Then
                     Fncデータ取得実行 = False
                 End If
@@ -317,7 +317,7 @@ Partial Public Class mFrmSK5101
 
             If Fncデータ取得実行 = True Then
                 .CntFP.mcntFPintPbar(1) = 9
-                .CntFP.cntsubFP_Disp(6)
+                .CntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)
                 If Fnc週売上_Get(1, False) = False Then
                     Fncデータ取得実行 = False
                 End If
@@ -325,7 +325,7 @@ Partial Public Class mFrmSK5101
 
             If Fncデータ取得実行 = True Then
                 .CntFP.mcntFPintPbar(1) = 10
-                .CntFP.cntsubFP_Disp(6)
+                .CntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)
                 If Fnc週売上_Get(0, False) = False Then
                     Fncデータ取得実行 = False
                 End If
@@ -333,7 +333,7 @@ Partial Public Class mFrmSK5101
 
             If Fncデータ取得実行 = True Then
                 .CntFP.mcntFPintPbar(1) = 11
-                .CntFP.cntsubFP_Disp(6)
+                .CntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)
                 If Fnc週売上_Get(0, True) = False Then
                     Fncデータ取得実行 = False
                 End If
@@ -341,7 +341,7 @@ Partial Public Class mFrmSK5101
 
             If Fncデータ取得実行 = True Then
                 .CntFP.mcntFPintPbar(1) = 12
-                .CntFP.cntsubFP_Disp(6)
+                .CntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)
                 If Fnc総仕入売上() = False Then
                     Fncデータ取得実行 = False
                 End If
@@ -350,7 +350,7 @@ Partial Public Class mFrmSK5101
 
             If Fncデータ取得実行 = True Then
                 .CntFP.mcntFPintPbar(1) = 13
-                .CntFP.cntsubFP_Disp(6)
+                .CntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)
                 ' Type 1 sorts descending and type 2 ascending. The other choice picks amount
                 ' first (1) or quantity first (2), and the remaining measure breaks ties.
                 If gintRbn1_Type = 1 And gintRbn3_Type = 1 Then
@@ -389,7 +389,7 @@ Partial Public Class mFrmSK5101
             ' steps below.
             If Fncデータ取得実行 = True Then
                 .CntFP.mcntFPintPbar(1) = 14
-                .CntFP.cntsubFP_Disp(6)
+                .CntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)
                 If gintRbn1_Type = 1 And gintRbn3_Type = 1 Then
                     ソート順 = " U_URKEI DESC , U_KOSU DESC "
                 ElseIf gintRbn1_Type = 1 And gintRbn3_Type = 2 Then
@@ -423,7 +423,7 @@ Partial Public Class mFrmSK5101
             '明細データ取得処理
             If Fncデータ取得実行 = True Then
                 .CntFP.mcntFPintPbar(1) = 15
-                .CntFP.cntsubFP_Disp(6)
+                .CntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)
                 If mdecRec_Cnt <> 0 Then
                     For i = 0 To CInt(mdecRec_Cnt) - 1
                         rowData = gdtbMain.Rows(i)
@@ -433,16 +433,16 @@ Partial Public Class mFrmSK5101
             End If
             If Fncデータ取得実行 = True Then
                 .CntFP.mcntFPintPbar(1) = 16
-                .CntFP.cntsubFP_Disp(6)
+                .CntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)
                 If mdecRec_Cnt <> 0 Then
                     subgdtbMain_To_gdtbTotal()
                 End If
             End If
             If Fncデータ取得実行 = True Then
                 .CntFP.mcntFPintPbar(1) = 17
-                .CntFP.cntsubFP_Disp(6)
+                .CntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)
                 .CntFP.mcntFPstrMsg = ""
-                .CntFP.cntsubFP_Disp(5)
+                .CntFP.cntsubFP_Disp(CntFPClass.mcDispMsg)
                 .CntFP.Refresh()
                 ' An empty result shows message 15 and returns False, so nothing goes on to print.
                 ' Focus goes back to the store field when it can take input, and otherwise to the
@@ -457,7 +457,7 @@ Partial Public Class mFrmSK5101
                                 gFrmプリント範囲.txt日付From.Focus()
                             End If
                             gFrmプリント範囲.CntFP.mcntFPintPbar(1) = 0
-                            gFrmプリント範囲.CntFP.cntsubFP_Disp(6)
+                            gFrmプリント範囲.CntFP.cntsubFP_Disp(CntFPClass.mcUnfixing)
                         End If
                     End With
                     Fncデータ取得実行 = False

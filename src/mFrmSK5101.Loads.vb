@@ -764,7 +764,7 @@ Partial Public Class mFrmSK5101
             End If
         End With
 
-        gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+        gFrmプリント範囲.CntFP.cntsubFP_Disp(CntFPClass.mcDispMsg)
 
         ' Full-width and half-width spaces are stripped from the title so that it can be used in
         ' the file name and dialog caption.
@@ -796,7 +796,7 @@ Partial Public Class mFrmSK5101
                                 gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                             End If
                         End With
-                        gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+                        gFrmプリント範囲.CntFP.cntsubFP_Disp(CntFPClass.mcDispMsg)
 
                         gstrIniCSV_WRITE_PATHLast = gobjCommDB.mstrCSV_Write_Path
 
@@ -808,7 +808,7 @@ Partial Public Class mFrmSK5101
                 If .FncGET_MSG(21, 21) = True Then
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                 End If
-                gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+                gFrmプリント範囲.CntFP.cntsubFP_Disp(CntFPClass.mcDispMsg)
 
             End With
         ElseIf pintReturn_Stats = 2 Then
@@ -816,7 +816,7 @@ Partial Public Class mFrmSK5101
                 If .FncGET_MSG(22, 22) = True Then
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                 End If
-                gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+                gFrmプリント範囲.CntFP.cntsubFP_Disp(CntFPClass.mcDispMsg)
 
             End With
         Else
@@ -824,7 +824,7 @@ Partial Public Class mFrmSK5101
                 If .FncGET_MSG(20, 20) = True Then
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                 End If
-                gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+                gFrmプリント範囲.CntFP.cntsubFP_Disp(CntFPClass.mcDispMsg)
 
             End With
         End If

@@ -120,29 +120,29 @@ Partial Public Class mFrmSK5101
             Dim strFileName As String = .mstrCSV_Write_File_Name
             intRtn = .mintCSV_Write_Status
 
-            ' Each status value picks its own message number, and every branch shows the panel in
-            ' mode 5. If the message lookup fails, the previous message text is shown unchanged.
+            ' Each status value picks its own message number, and every branch shows it in the
+            ' panel's message line. If the message lookup fails, the previous text is shown unchanged.
             Select Case intRtn
                 Case 0
                     If .FncGET_MSG(29, 29) = True Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
-                    gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+                    gFrmプリント範囲.CntFP.cntsubFP_Disp(CntFPClass.mcDispMsg)
                 Case 1
                     If .FncGET_MSG(21, 21) = True Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
-                    gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+                    gFrmプリント範囲.CntFP.cntsubFP_Disp(CntFPClass.mcDispMsg)
                 Case 2
                     If .FncGET_MSG(22, 22) = True Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
-                    gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+                    gFrmプリント範囲.CntFP.cntsubFP_Disp(CntFPClass.mcDispMsg)
                 Case Else
                     If .FncGET_MSG(20, 20) = True Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
-                    gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
+                    gFrmプリント範囲.CntFP.cntsubFP_Disp(CntFPClass.mcDispMsg)
             End Select
         End With
         ' The dialog status is passed back unchanged for the caller to act on.

@@ -382,7 +382,7 @@ Partial Public Class mFrmSK5101
             For i = 1 To 24
                 .Fkey(i) = .CntFP.mcntFPintF_FUNC(i)
             Next i
-            .CntFP.cntsubFP_Disp(1)
+            .CntFP.cntsubFP_Disp(CntFPClass.mcDispFix)
 
             .mblnChk_Cancel = False
 

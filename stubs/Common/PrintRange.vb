@@ -285,7 +285,7 @@ Namespace Frmプリント範囲
             For i As Integer = 1 To 24
                 CntFP.mcntFPintF_FUNC(i) = Fkey(i)
             Next
-            CntFP.cntsubFP_Disp(1)
+            CntFP.cntsubFP_Disp(CntFPClass.mcDispFix)
         End Sub
 
         Private Sub mFrmプリント範囲_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
