@@ -21,7 +21,7 @@ Public Class RptSK5101_Out
     ''' Counts formatted detail rows to alternate the background colour. DataInitialize sets it back
     ''' to 0.
     ''' </summary>
-    Dim i As Integer = 1
+    Dim mintDetailCnt As Integer = 1
     Dim mintGyo As Integer
     Dim mintDataMax As Integer
     ''' <summary>
@@ -44,7 +44,7 @@ Public Class RptSK5101_Out
     ''' Runs once before any FetchData call. It sets up the header labels, declares all unbound
     ''' fields and sets the values that stay the same on every row.
     ''' </summary>
-    Private Sub RptMT2802_Out_DataInitialize(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.DataInitialize
+    Private Sub RptSK5101_Out_DataInitialize(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.DataInitialize
         ' When gintIniTotalPage is 1, txtTotalPage accumulates over the whole report rather than
         ' per page, Label6 is moved, and the per-page number with its label is hidden.
         If gintIniTotalPage = 1 Then
@@ -112,8 +112,8 @@ Public Class RptSK5101_Out
         Fields.Add("KOUSEIHI")
 
         ' Resets the colour counter used by Detail_Format, so the first printed row is always
-        ' White whatever i held at construction.
-        i = 0
+        ' White whatever mintDetailCnt held at construction.
+        mintDetailCnt = 0
         mintPage = 0
         mintGyo = 0
         mbln1LinePrint = True
@@ -135,7 +135,7 @@ Public Class RptSK5101_Out
     ''' Called once per record. It sets EOF = False after filling a row, and EOF = True once mintI
     ''' passes the last row, which happens on the first call when gdtbMain is empty.
     ''' </summary>
-    Private Sub RptMT2802_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
+    Private Sub RptSK5101_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
         If mintI > (mintDitailMax - 1) Then
             eArgs.EOF = True  ' No more records after this code executes.
             Exit Sub
@@ -293,14 +293,14 @@ Public Class RptSK5101_Out
         eArgs.EOF = False
     End Sub
     Private Sub Detail_Format(ByVal sender As Object, ByVal e As EventArgs) Handles Detail.Format
-        ' Even counts paint White and odd counts paint WhiteSmoke. The counter is i, not mintI, so
-        ' it follows formatted detail sections rather than fetched rows.
-        If i Mod 2 = 0 Then
+        ' Even counts paint White and odd counts paint WhiteSmoke. The counter is mintDetailCnt,
+        ' not mintI, so it follows formatted detail sections rather than fetched rows.
+        If mintDetailCnt Mod 2 = 0 Then
             Detail.BackColor = System.Drawing.Color.White
         Else
             Detail.BackColor = System.Drawing.Color.WhiteSmoke
         End If
-        i = i + 1
+        mintDetailCnt = mintDetailCnt + 1
     End Sub
 
     ''' <summary>
@@ -641,7 +641,7 @@ Public Class RptSK5101_Out
         ' DataTable初期化
         dtbTitle = New DataTable
         ' DataTableのカラムを設定
-        Call subdtbTilet_New_Set(dtbTitle)
+        Call subdtbTitle_New_Set(dtbTitle)
         ' −1 means no condition stored yet. Sub検索条件格納 raises it once per added row, so it ends as
         ' the last row index.
         intTmax = -1
@@ -800,7 +800,7 @@ Public Class RptSK5101_Out
     ''' Adds the five columns with their defaults. It must run before Sub検索条件格納, which writes to
     ''' them by name.
     ''' </summary>
-    Private Sub subdtbTilet_New_Set(ByRef dtbtitle As DataTable)
+    Private Sub subdtbTitle_New_Set(ByRef dtbtitle As DataTable)
 
         ' 初期化
         dtbtitle.Clear()

@@ -17,7 +17,7 @@ Public Class mFrmRptPrint
     '
     '           mFrmRptPrintのLoad
     '---------------------------------------------------------------------
-    Private Sub mFrmRptPrint_get_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Private Sub mFrmRptPrint_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) _
             Handles MyBase.Load
 
         'システム日付取得
@@ -125,7 +125,7 @@ Public Class mFrmRptPrint
     '       デリからのプレビュー処理
     '-----------------------------------------------------------------
     Private Sub subCreateRun()
-        Dim prt As New rptSK5101_Out
+        Dim prt As New RptSK5101_Out
 
         Viewer1.Document = prt.Document
         ' Only a setting of exactly 1 runs the report with True.
@@ -139,7 +139,7 @@ Public Class mFrmRptPrint
     End Sub
 
 
-    Private Sub rptmFrmRptPrint_Shown(ByVal sender As Object, ByVal e As System.EventArgs) _
+    Private Sub mFrmRptPrint_Shown(ByVal sender As Object, ByVal e As System.EventArgs) _
         Handles MyBase.Shown
 
         With Me
@@ -212,7 +212,7 @@ Public Class mFrmRptPrint
     End Sub
 
 
-    Private Sub virPrtViewer_ToolClick(ByVal sender As Object, ByVal e As DataDynamics.ActiveReports.Toolbar.ToolClickEventArgs) _
+    Private Sub Viewer1_ToolClick(ByVal sender As Object, ByVal e As DataDynamics.ActiveReports.Toolbar.ToolClickEventArgs) _
         Handles Viewer1.ToolClick
 
 

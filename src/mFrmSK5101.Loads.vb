@@ -508,7 +508,7 @@ Partial Public Class mFrmSK5101
         Dim i As Integer
         Dim pdtb As DataTable
         Dim pintBumon_Work As Integer
-        Dim pintLANK_Work As Integer
+        Dim pintBumon_Bak As Integer
 
         '期間指定を２つに分割、売上個数２００２の期間４月＞12月２００３の期間４月＞12月
         'ソフト的にランクづけしたいが？～１０位だけ出力したい、
@@ -565,10 +565,10 @@ Partial Public Class mFrmSK5101
             Dim dr As DataRow = gdtbMain.Rows(i)
 
             pintBumon_Work = CInt(dr("BUMON"))  'マスター更新配列のセット
-            If pintBumon_Work = pintLANK_Work Then
+            If pintBumon_Work = pintBumon_Bak Then
                 pintLankWork += 1
             Else
-                pintLANK_Work = pintBumon_Work
+                pintBumon_Bak = pintBumon_Work
                 pintLankWork = 1
             End If
             dr.Item("U_LANK") = pintLankWork

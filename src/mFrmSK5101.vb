@@ -268,7 +268,7 @@ Partial Public Class mFrmSK5101
     ''' This form is disabled and tiny; the print-range dialog is the real screen. It is shown
     ''' modally, and when it returns this form closes.
     ''' </summary>
-    Private Sub FrmSK5101_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub mFrmSK5101_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         Dim i As Integer
         '表示処理------------------------------------------------------------------
         If gFrmプリント範囲 Is Nothing Then Exit Sub
