@@ -157,7 +157,7 @@ Public Class mFrmRptPrint
             'フォームを手前に表示
             .BringToFront()
 
-            .Viewer1.ReportViewer.Zoom() = 0.83
+            .Viewer1.ReportViewer.Zoom = 0.83
 
             ' The higher index is removed first so that index 2 still refers to the original tool.
             .Viewer1.Toolbar.Tools.RemoveAt(4)
@@ -168,7 +168,7 @@ Public Class mFrmRptPrint
             tool_print = New DataDynamics.ActiveReports.Toolbar.Button
             With tool_print
                 .Caption = "F9 印刷"
-                .ToolTip() = "印刷"
+                .ToolTip = "印刷"
                 .ImageIndex = 1
                 .ButtonStyle = DataDynamics.ActiveReports.Toolbar.ButtonStyle.TextAndIcon
                 ' This Id and 444 below are what ToolClick matches on.

@@ -21,15 +21,12 @@ Partial Public Class mFrmSK5101
 
         Dim wkCSVBuffer As String
 
-        'フォーム情報設定
-        Dim ofrmPrintRange As Frmプリント範囲.mFrmプリント範囲 = gFrmプリント範囲
-
         '初期化
         wkCSVBuffer = ""
 
         '店ｺｰﾄﾞ(FROM)
-        wkCSVBuffer = wkCSVBuffer & Replace(ofrmPrintRange.lbl店舗.Text, "*", "") & ","
-        wkCSVBuffer = wkCSVBuffer & ofrmPrintRange.lbl店舗NmFrom.Text & ","
+        wkCSVBuffer = wkCSVBuffer & Replace(gFrmプリント範囲.lbl店舗.Text, "*", "") & ","
+        wkCSVBuffer = wkCSVBuffer & gFrmプリント範囲.lbl店舗NmFrom.Text & ","
 
         'ＣＳＶ出力（店舗）
         If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, wkCSVBuffer) = True Then
@@ -37,40 +34,40 @@ Partial Public Class mFrmSK5101
             '初期化
             wkCSVBuffer = ""
             '部門コード(FROM)
-            wkCSVBuffer = wkCSVBuffer & Replace(ofrmPrintRange.lbl部門.Text, "*", "") & ","
-            wkCSVBuffer = wkCSVBuffer & ofrmPrintRange.lbl部門NmFrom.Text & ","
+            wkCSVBuffer = wkCSVBuffer & Replace(gFrmプリント範囲.lbl部門.Text, "*", "") & ","
+            wkCSVBuffer = wkCSVBuffer & gFrmプリント範囲.lbl部門NmFrom.Text & ","
 
             'ＣＳＶ出力（商品部門）
             If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, wkCSVBuffer) = True Then
                 '初期化
                 wkCSVBuffer = ""
                 '季節コード(FROM)
-                wkCSVBuffer = wkCSVBuffer & Replace(ofrmPrintRange.lbl季節.Text, "*", "") & ","
-                wkCSVBuffer = wkCSVBuffer & ofrmPrintRange.txt季節From.Text & ","
-                wkCSVBuffer = wkCSVBuffer & ofrmPrintRange.lbl季節NmFrom.Text & ","
+                wkCSVBuffer = wkCSVBuffer & Replace(gFrmプリント範囲.lbl季節.Text, "*", "") & ","
+                wkCSVBuffer = wkCSVBuffer & gFrmプリント範囲.txt季節From.Text & ","
+                wkCSVBuffer = wkCSVBuffer & gFrmプリント範囲.lbl季節NmFrom.Text & ","
                 ' The "～" field separates the FROM and TO parts of the range into their own
                 ' columns.
                 wkCSVBuffer = wkCSVBuffer & "～,"
                 '季節コード(TO)
-                wkCSVBuffer = wkCSVBuffer & ofrmPrintRange.txt季節To.Text & ","
-                wkCSVBuffer = wkCSVBuffer & ofrmPrintRange.lbl季節NmTo.Text & ","
+                wkCSVBuffer = wkCSVBuffer & gFrmプリント範囲.txt季節To.Text & ","
+                wkCSVBuffer = wkCSVBuffer & gFrmプリント範囲.lbl季節NmTo.Text & ","
 
                 'ＣＳＶ出力（季節）
                 If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, wkCSVBuffer) = True Then
                     '初期化
                     wkCSVBuffer = ""
                     'ラジオボタン１
-                    wkCSVBuffer = wkCSVBuffer & ofrmPrintRange.gbox_rbn_1.Text & ","
+                    wkCSVBuffer = wkCSVBuffer & gFrmプリント範囲.gbox_rbn_1.Text & ","
 
                     ' There is no Case Else. For any other value, only the group caption is
                     ' written, with no choice after it.
                     Select Case gintRbn1_Type
                         Case 1
                             '指定なし
-                            wkCSVBuffer = wkCSVBuffer & ofrmPrintRange.rbn1_1.Text & ","
+                            wkCSVBuffer = wkCSVBuffer & gFrmプリント範囲.rbn1_1.Text & ","
                         Case 2
                             '指定あり
-                            wkCSVBuffer = wkCSVBuffer & ofrmPrintRange.rbn1_2.Text & ","
+                            wkCSVBuffer = wkCSVBuffer & gFrmプリント範囲.rbn1_2.Text & ","
                     End Select
 
 
@@ -79,15 +76,15 @@ Partial Public Class mFrmSK5101
                         '初期化
                         wkCSVBuffer = ""
                         'ラジオボタン3
-                        wkCSVBuffer = wkCSVBuffer & ofrmPrintRange.gbox_rbn_3.Text & ","
+                        wkCSVBuffer = wkCSVBuffer & gFrmプリント範囲.gbox_rbn_3.Text & ","
 
                         Select Case gintRbn3_Type
                             Case 1
                                 '単品
-                                wkCSVBuffer = wkCSVBuffer & ofrmPrintRange.rbn3_1.Text & ","
+                                wkCSVBuffer = wkCSVBuffer & gFrmプリント範囲.rbn3_1.Text & ","
                             Case 2
                                 'クラス
-                                wkCSVBuffer = wkCSVBuffer & ofrmPrintRange.rbn3_2.Text & ","
+                                wkCSVBuffer = wkCSVBuffer & gFrmプリント範囲.rbn3_2.Text & ","
                         End Select
 
                         'ＣＳＶ出力（ラジオボタン3）
@@ -95,18 +92,18 @@ Partial Public Class mFrmSK5101
                             '初期化
                             wkCSVBuffer = ""
                             '作成パターン(FROM)
-                            wkCSVBuffer = wkCSVBuffer & Replace(ofrmPrintRange.lblレポート.Text, "*", "") & ","
+                            wkCSVBuffer = wkCSVBuffer & Replace(gFrmプリント範囲.lblレポート.Text, "*", "") & ","
                             ' The text must parse as an integer, or CInt throws before
                             ' anything is written. "#0" drops leading zeros, so "05" becomes
                             ' 5.
-                            wkCSVBuffer = wkCSVBuffer & Format(CInt(ofrmPrintRange.txtレポートFrom.Text), "#0") & ","
+                            wkCSVBuffer = wkCSVBuffer & Format(CInt(gFrmプリント範囲.txtレポートFrom.Text), "#0") & ","
 
                             'ＣＳＶ出力（作成パターン)
                             If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, wkCSVBuffer) = True Then
                                 '初期化
                                 wkCSVBuffer = ""
                                 'ラジオボタン2
-                                wkCSVBuffer = wkCSVBuffer & ofrmPrintRange.gbox_rbn_2.Text & ","
+                                wkCSVBuffer = wkCSVBuffer & gFrmプリント範囲.gbox_rbn_2.Text & ","
 
                                 ' The choice text is written as displayed. The numeric type
                                 ' also selects the scaling used for columns 23 and 27 in the
@@ -114,13 +111,13 @@ Partial Public Class mFrmSK5101
                                 Select Case gintRbn2_Type
                                     Case 1
                                         '日単位
-                                        wkCSVBuffer = wkCSVBuffer & ofrmPrintRange.rbn2_1.Text & ","
+                                        wkCSVBuffer = wkCSVBuffer & gFrmプリント範囲.rbn2_1.Text & ","
                                     Case 2
                                         '月単位
-                                        wkCSVBuffer = wkCSVBuffer & ofrmPrintRange.rbn2_2.Text & ","
+                                        wkCSVBuffer = wkCSVBuffer & gFrmプリント範囲.rbn2_2.Text & ","
                                     Case 3
                                         '週単位
-                                        wkCSVBuffer = wkCSVBuffer & ofrmPrintRange.rbn2_3.Text & ","
+                                        wkCSVBuffer = wkCSVBuffer & gFrmプリント範囲.rbn2_3.Text & ","
                                 End Select
 
                                 'ＣＳＶ出力（ラジオボタン2）
@@ -128,18 +125,18 @@ Partial Public Class mFrmSK5101
                                     '初期化
                                     wkCSVBuffer = ""
                                     '日付
-                                    wkCSVBuffer = wkCSVBuffer & Replace(ofrmPrintRange.lbl日付.Text, "*", "") & ","
-                                    wkCSVBuffer = wkCSVBuffer & ofrmPrintRange.txt日付From.Text & ","
+                                    wkCSVBuffer = wkCSVBuffer & Replace(gFrmプリント範囲.lbl日付.Text, "*", "") & ","
+                                    wkCSVBuffer = wkCSVBuffer & gFrmプリント範囲.txt日付From.Text & ","
 
                                     'ＣＳＶ出力（日付)
                                     If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, wkCSVBuffer) = True Then
                                         '初期化
                                         wkCSVBuffer = ""
                                         '（年月日）
-                                        wkCSVBuffer = wkCSVBuffer & Replace(ofrmPrintRange.lbl年月日.Text, "*", "") & ","
-                                        wkCSVBuffer = wkCSVBuffer & ofrmPrintRange.txt年月日From.Text & ","
+                                        wkCSVBuffer = wkCSVBuffer & Replace(gFrmプリント範囲.lbl年月日.Text, "*", "") & ","
+                                        wkCSVBuffer = wkCSVBuffer & gFrmプリント範囲.txt年月日From.Text & ","
                                         wkCSVBuffer = wkCSVBuffer & "～,"
-                                        wkCSVBuffer = wkCSVBuffer & ofrmPrintRange.txt年月日To.Text & ","
+                                        wkCSVBuffer = wkCSVBuffer & gFrmプリント範囲.txt年月日To.Text & ","
 
                                         'ＣＳＶ出力（年月日)
                                         If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, wkCSVBuffer) = True Then
@@ -170,9 +167,6 @@ Partial Public Class mFrmSK5101
         Else
             rtncode = False
         End If
-
-        'フォーム情報設定用
-        ofrmPrintRange = Nothing
 
         'スペース１行出力
         wkCSVBuffer = ""

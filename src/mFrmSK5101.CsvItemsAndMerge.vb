@@ -53,10 +53,10 @@ Partial Public Class mFrmSK5101
                     Else
                         ' SSDATE is a yyyymmdd integer. The "0000/00/00" format inserts slashes,
                         ' and the string is then converted to a date.
-                        dteS = CStr(Format(CInt(rowTarget("SSDATE")), "0000/00/00"))    '開始日
+                        dteS = Format(CInt(rowTarget("SSDATE")), "0000/00/00")    '開始日
                         ' The From date box must hold an 8-digit date once its slashes are
                         ' removed, or this conversion throws.
-                        dteH = CStr(Format(CInt(Replace(gFrmプリント範囲.txt日付From.Text, "/", "")), "0000/00/00"))
+                        dteH = Format(CInt(Replace(gFrmプリント範囲.txt日付From.Text, "/", "")), "0000/00/00")
 
                         ' This counts days inclusively and ignores which date is later. The same
                         ' day gives 1, and ten days apart gives 11.
@@ -397,11 +397,9 @@ Partial Public Class mFrmSK5101
 
     Private Sub subhinban_UpDate(ByVal RowFind As DataRow, ByVal dROW As DataRow)
         Dim intSSDATE As Integer
-        Dim intESDATE As Integer
         Dim intSSDATE_DB As Integer
 
         intSSDATE = CInt(RowFind.Item("SSDATE"))
-        intESDATE = CInt(RowFind.Item("ESDATE"))
         intSSDATE_DB = CInt(dROW.Item("TENPOJAN_UKEI_S"))
 
         ' SSDATE keeps the earliest date seen, with 0 meaning no date yet. Dates are yyyymmdd

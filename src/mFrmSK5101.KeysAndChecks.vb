@@ -319,9 +319,7 @@ Partial Public Class mFrmSK5101
     Private Sub sub集計明細_共通項目作成_1()
         ' Index map for gPara基本: 3 is store, 6 department, 29 season, 35 arrival date. An item
         ' flag of 0 leaves that item unfiltered.
-        Dim Wfrm集計 As Frm集計明細.mFrm集計明細 = gFrm集計明細
-
-        With Wfrm集計
+        With gFrm集計明細
 
             '----------- *** 店舗 *** ---------------------------------------
             If gudt項目Data(1).mintFlag <> 0 Then
@@ -418,9 +416,7 @@ Partial Public Class mFrmSK5101
     ''' Same as _1, except that the arrival date filter is never set.
     ''' </summary>
     Private Sub sub集計明細_共通項目作成_2()
-        Dim Wfrm集計 As Frm集計明細.mFrm集計明細 = gFrm集計明細
-
-        With Wfrm集計
+        With gFrm集計明細
 
             '----------- *** 店舗 *** ---------------------------------------
             If gudt項目Data(1).mintFlag <> 0 Then
@@ -498,8 +494,6 @@ Partial Public Class mFrmSK5101
         Dim i As Integer
         Dim j As Integer
 
-        j = gFrmプリント範囲.gFrm店舗選択.mintTenpo_Max
-
         With gFrm集計明細
             j = -1
 
@@ -533,8 +527,6 @@ Partial Public Class mFrmSK5101
     Private Sub sub部門_範囲_To_集計()
         Dim i As Integer
         Dim j As Integer
-
-        j = gFrmプリント範囲.gFrm部門選択.mintBumon_Max
 
         With gFrm集計明細
             j = -1

@@ -16,40 +16,36 @@ Partial Public Class mFrmSK5101
     ''' non-numeric fields.
     ''' </summary>
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim Index As Integer
-
-        Index = intI
-
-        gudt項目Data(Index).mstrName = strData(1)
-        gudt項目Data(Index).mintFlag = CInt(strData(2))
-        gudt項目Data(Index).mintKey = CInt(strData(3))
-        gudt項目Data(Index).mintPosX = CInt(strData(4))
-        gudt項目Data(Index).mintPosY = CInt(strData(5))
-        gudt項目Data(Index).mintIndex = CInt(strData(6))
-        gudt項目Data(Index).mintTabStop = CInt(strData(7))
-        gudt項目Data(Index).mintHome = CInt(strData(8))
-        gudt項目Data(Index).mintOrder = CInt(strData(9))
-        gudt項目Data(Index).mintNoteFlag = CInt(strData(10))
-        gudt項目Data(Index).mstrNoteContents = strData(11)
+        gudt項目Data(intI).mstrName = strData(1)
+        gudt項目Data(intI).mintFlag = CInt(strData(2))
+        gudt項目Data(intI).mintKey = CInt(strData(3))
+        gudt項目Data(intI).mintPosX = CInt(strData(4))
+        gudt項目Data(intI).mintPosY = CInt(strData(5))
+        gudt項目Data(intI).mintIndex = CInt(strData(6))
+        gudt項目Data(intI).mintTabStop = CInt(strData(7))
+        gudt項目Data(intI).mintHome = CInt(strData(8))
+        gudt項目Data(intI).mintOrder = CInt(strData(9))
+        gudt項目Data(intI).mintNoteFlag = CInt(strData(10))
+        gudt項目Data(intI).mstrNoteContents = strData(11)
         ' Field 12 is read only when mintFlag is 1; otherwise the flag is forced to 0.
-        If gudt項目Data(Index).mintFlag = 1 Then
-            gudt項目Data(Index).mintToTxtFlag = CInt(strData(12))
+        If gudt項目Data(intI).mintFlag = 1 Then
+            gudt項目Data(intI).mintToTxtFlag = CInt(strData(12))
         Else
-            gudt項目Data(Index).mintToTxtFlag = 0
+            gudt項目Data(intI).mintToTxtFlag = 0
         End If
         ' Entry 16 keeps its initial range as text, with To trimmed. Every other entry parses the
         ' range as Long.
         If intI = 16 Then
-            gudt項目Data(Index).mstrInitFrom = strData(13)
-            gudt項目Data(Index).mstrInitTo = strData(14).Trim
+            gudt項目Data(intI).mstrInitFrom = strData(13)
+            gudt項目Data(intI).mstrInitTo = strData(14).Trim
         Else
-            gudt項目Data(Index).mlngInitFrom = CLng(strData(13))
-            gudt項目Data(Index).mlngInitTo = CLng(strData(14))
+            gudt項目Data(intI).mlngInitFrom = CLng(strData(13))
+            gudt項目Data(intI).mlngInitTo = CLng(strData(14))
         End If
-        gudt項目Data(Index).mintNnsMaxByte = CInt(strData(15))
-        gudt項目Data(Index).mintCopyFlag = CInt(strData(16))
-        gudt項目Data(Index).mstrMemo1 = strData(17)
-        gudt項目Data(Index).mstrMemo2 = strData(18)
+        gudt項目Data(intI).mintNnsMaxByte = CInt(strData(15))
+        gudt項目Data(intI).mintCopyFlag = CInt(strData(16))
+        gudt項目Data(intI).mstrMemo1 = strData(17)
+        gudt項目Data(intI).mstrMemo2 = strData(18)
 
     End Sub
 
@@ -80,40 +76,36 @@ Partial Public Class mFrmSK5101
     ''' strData needs at least 31 elements; element 0 is not read.
     ''' </summary>
     Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim Index As Integer
-
-        Index = intI
-
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm1 = strData(1)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm2 = strData(2)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm3 = strData(3)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm4 = strData(4)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm5 = strData(5)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm6 = strData(6)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm7 = strData(7)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm8 = strData(8)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm9 = strData(9)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm10 = strData(10)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm11 = strData(11)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm12 = strData(12)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm13 = strData(13)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm14 = strData(14)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm15 = strData(15)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm16 = strData(16)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm17 = strData(17)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm18 = strData(18)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm19 = strData(19)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm20 = strData(20)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm21 = strData(21)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm22 = strData(22)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm23 = strData(23)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm24 = strData(24)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm25 = strData(25)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm26 = strData(26)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm27 = strData(27)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm28 = strData(28)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm29 = strData(29)
-        gudt帳票ヘッダー項目Data(Index).mstrHeaderNm30 = strData(30)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm1 = strData(1)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm2 = strData(2)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm3 = strData(3)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm4 = strData(4)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm5 = strData(5)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm6 = strData(6)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm7 = strData(7)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm8 = strData(8)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm9 = strData(9)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm10 = strData(10)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm11 = strData(11)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm12 = strData(12)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm13 = strData(13)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm14 = strData(14)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm15 = strData(15)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm16 = strData(16)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm17 = strData(17)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm18 = strData(18)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm19 = strData(19)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm20 = strData(20)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm21 = strData(21)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm22 = strData(22)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm23 = strData(23)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm24 = strData(24)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm25 = strData(25)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm26 = strData(26)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm27 = strData(27)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm28 = strData(28)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm29 = strData(29)
+        gudt帳票ヘッダー項目Data(intI).mstrHeaderNm30 = strData(30)
 
     End Sub
 
@@ -142,7 +134,7 @@ Partial Public Class mFrmSK5101
 
         With gobjTenpo
             .mintKAISYA = gintIni会社
-            .FncBUKA_DataTable_Get(gdtbTenpo, CInt(0), CInt(99999))
+            .FncBUKA_DataTable_Get(gdtbTenpo, 0, 99999)
         End With
     End Sub
     ''' <summary>
@@ -171,13 +163,9 @@ Partial Public Class mFrmSK5101
         Dim pblnRetUnKnown As Boolean = True
         Dim pstrSQL_Where As String
         Dim pobjTANAKAN_SUB As clsTANAKAN_SUB.mclsTANAKAN_SUB
-        Dim pFrm集計明細 As Frm集計明細.mFrm集計明細
 
 
-        ' The local is only an alias of the shared gFrm集計明細 instance, so clearing it later does
-        ' not close or release the dialog.
-        pFrm集計明細 = gFrm集計明細
-        With pFrm集計明細
+        With gFrm集計明細
             ' Every caller resets the shared dialog with subPara_new before setting its own flags,
             ' so earlier settings are not meant to carry into this run.
             .subPara_new()
@@ -241,7 +229,6 @@ Partial Public Class mFrmSK5101
             End If
 
         End With
-        pFrm集計明細 = Nothing
 
         FncTANAKAN_Data_Set = pblnRetUnKnown
 
@@ -630,28 +617,22 @@ Partial Public Class mFrmSK5101
     End Sub
 
     Public Sub gFrmプリント範囲_TxtChg(ByVal e As Integer)
-        Dim pFrmプリント範囲 As Frmプリント範囲.mFrmプリント範囲
-        pFrmプリント範囲 = gFrmプリント範囲
         Select Case e
             Case 1  ' 開始店舗ＣＳＶコード　（至店チェック）
         End Select
-        pFrmプリント範囲 = Nothing
 
     End Sub
 
     Public Sub gFrmプリント範囲_Lost(ByVal e As Integer)
-        Dim pFrmプリント範囲 As Frmプリント範囲.mFrmプリント範囲
 
         If IsNothing(gFrmプリント範囲) = True Then Exit Sub
-        pFrmプリント範囲 = gFrmプリント範囲
         ' The cancel flag is cleared on every lost-focus, so one cancel skips only one check.
-        If pFrmプリント範囲.mblnChk_Cancel = False Then
+        If gFrmプリント範囲.mblnChk_Cancel = False Then
             Select Case e
                 Case 1  '対象処理店舗コード
             End Select
         End If
-        pFrmプリント範囲.mblnChk_Cancel = False
-        pFrmプリント範囲 = Nothing
+        gFrmプリント範囲.mblnChk_Cancel = False
     End Sub
 
     '帳票用　共通項目　2003/02/24
@@ -755,7 +736,6 @@ Partial Public Class mFrmSK5101
     ''' </summary>
     Private Sub subＣＳＶ書出処理()
 
-        Dim pstrReturn_Path As String
         Dim pintReturn_Stats As Integer
 
         With gobjCommDB
@@ -782,7 +762,6 @@ Partial Public Class mFrmSK5101
 
         gobjCommDB.pfcCSV_Write_Main()
 
-        pstrReturn_Path = gobjCommDB.mstrCSV_Write_File_Name
         pintReturn_Stats = gobjCommDB.mintCSV_Write_Status
 
         ' Status 0 means a file was chosen. Statuses 1 and 2 and any other value each show their

@@ -370,7 +370,7 @@ Partial Public Class mFrmSK5101
         With gudtチェックボックス項目Data(intI)
 
             .mintFlag = CInt(strData(1))
-            .mstrGbxNm = CStr(strData(2))
+            .mstrGbxNm = strData(2)
 
             .mintLocationX = CInt(strData(3))
             .mintLocationY = CInt(strData(4))
@@ -381,32 +381,32 @@ Partial Public Class mFrmSK5101
             .mblnchkNm1Flag = CBool(strData(7))
             .mintchkNm1_X = CInt(strData(8))
             .mintchkNm1_Y = CInt(strData(9))
-            .mstrchkNm1 = (strData(10)).Trim
+            .mstrchkNm1 = strData(10).Trim
 
             .mblnchkNm2Flag = CBool(strData(11))
             .mintchkNm2_X = CInt(strData(12))
             .mintchkNm2_Y = CInt(strData(13))
-            .mstrchkNm2 = (strData(14)).Trim
+            .mstrchkNm2 = strData(14).Trim
 
             .mblnchkNm3Flag = CBool(strData(15))
             .mintchkNm3_X = CInt(strData(16))
             .mintchkNm3_Y = CInt(strData(17))
-            .mstrchkNm3 = (strData(18)).Trim
+            .mstrchkNm3 = strData(18).Trim
 
             .mblnchkNm4Flag = CBool(strData(19))
             .mintchkNm4_X = CInt(strData(20))
             .mintchkNm4_Y = CInt(strData(21))
-            .mstrchkNm4 = (strData(22)).Trim
+            .mstrchkNm4 = strData(22).Trim
 
             .mblnchkNm5Flag = CBool(strData(23))
             .mintchkNm5_X = CInt(strData(24))
             .mintchkNm5_Y = CInt(strData(25))
-            .mstrchkNm5 = (strData(26)).Trim
+            .mstrchkNm5 = strData(26).Trim
 
             .mblnchkNm6Flag = CBool(strData(27))
             .mintchkNm6_X = CInt(strData(28))
             .mintchkNm6_Y = CInt(strData(29))
-            .mstrchkNm6 = (strData(30)).Trim
+            .mstrchkNm6 = strData(30).Trim
 
         End With
 
@@ -421,7 +421,7 @@ Partial Public Class mFrmSK5101
         With gudtラジオボックス項目Data(intI)
 
             .mintFlag = CInt(strData(1))
-            .mstrGbxNm = CStr(strData(2))
+            .mstrGbxNm = strData(2)
 
             .mintLocationX = CInt(strData(3))
             .mintLocationY = CInt(strData(4))
@@ -432,32 +432,32 @@ Partial Public Class mFrmSK5101
             .mblnchkNm1Flag = CBool(strData(7))
             .mintchkNm1_X = CInt(strData(8))
             .mintchkNm1_Y = CInt(strData(9))
-            .mstrchkNm1 = (strData(10)).Trim
+            .mstrchkNm1 = strData(10).Trim
 
             .mblnchkNm2Flag = CBool(strData(11))
             .mintchkNm2_X = CInt(strData(12))
             .mintchkNm2_Y = CInt(strData(13))
-            .mstrchkNm2 = (strData(14)).Trim
+            .mstrchkNm2 = strData(14).Trim
 
             .mblnchkNm3Flag = CBool(strData(15))
             .mintchkNm3_X = CInt(strData(16))
             .mintchkNm3_Y = CInt(strData(17))
-            .mstrchkNm3 = (strData(18)).Trim
+            .mstrchkNm3 = strData(18).Trim
 
             .mblnchkNm4Flag = CBool(strData(19))
             .mintchkNm4_X = CInt(strData(20))
             .mintchkNm4_Y = CInt(strData(21))
-            .mstrchkNm4 = (strData(22)).Trim
+            .mstrchkNm4 = strData(22).Trim
 
             .mblnchkNm5Flag = CBool(strData(23))
             .mintchkNm5_X = CInt(strData(24))
             .mintchkNm5_Y = CInt(strData(25))
-            .mstrchkNm5 = (strData(26)).Trim
+            .mstrchkNm5 = strData(26).Trim
 
             .mblnchkNm6Flag = CBool(strData(27))
             .mintchkNm6_X = CInt(strData(28))
             .mintchkNm6_Y = CInt(strData(29))
-            .mstrchkNm6 = (strData(30)).Trim
+            .mstrchkNm6 = strData(30).Trim
 
         End With
 

@@ -117,7 +117,6 @@ Partial Public Class mFrmSK5101
 
             '共通ダイヤログ側の処理へ移動
             Call .pfcCSV_Write_Main()
-            Dim strFileName As String = .mstrCSV_Write_File_Name
             intRtn = .mintCSV_Write_Status
 
             ' Each status value picks its own message number, and every branch shows it in the

@@ -500,9 +500,6 @@ SUB_EXIT:
         '機能説明  : SQL処理の実行
         '
         '---------------------------------------------------------------------------
-        Dim intRec As Integer
-        Dim myerror As Exception
-
         Try
             '--------------------------------------------------------------
             With mcmdMate
@@ -514,13 +511,12 @@ SUB_EXIT:
 
             ' When mtrnOracle is Nothing, the statement runs outside any explicit transaction.
             mcmdMate.Transaction = mtrnOracle
-            intRec = mcmdMate.ExecuteNonQuery()
+            mcmdMate.ExecuteNonQuery()
 
             FncSQL_write_Exec = True
 
         Catch ex As Exception
-            myerror = ex
-            gobjCommDB.psbログ出力ERR(gstrPGMID, strSQL, myerror)
+            gobjCommDB.psbログ出力ERR(gstrPGMID, strSQL, ex)
             FncSQL_write_Exec = False
         End Try
 
