@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Job 6: F8 ＣＳＶ writes the conditions, headings, total row and one row per product.</summary>
+''' <summary>F8 ＣＳＶ writes the conditions, headings, total row and one row per product.</summary>
 Public Class CsvTests
 
     Private ReadOnly SJIS As Text.Encoding = Text.Encoding.GetEncoding("Shift_JIS")

@@ -1,4 +1,4 @@
-''' <summary>Job 2 and the gathering that every output key runs: the checks, then the ranked data.</summary>
+''' <summary>Free selection and the gathering that every output key runs: the checks, then the ranked data.</summary>
 Public Class GatherTests
 
     Public Sub New()

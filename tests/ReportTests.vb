@@ -1,7 +1,7 @@
 Imports System.IO
 Imports DataDynamics.ActiveReports.Document
 
-''' <summary>Jobs 3 to 5: F5 表示 (preview), F6 即印字 (printer), F7 ＰＤＦ, each pressed on the print-range screen.</summary>
+''' <summary>F5 表示 (preview), F6 即印字 (printer), F7 ＰＤＦ, each pressed on the print-range screen.</summary>
 Public Class ReportTests
 
     Public Sub New()

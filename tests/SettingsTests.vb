@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Jobs 7 and 8: Shift+F5 設定 behind the supervisor password; the staff number kept on exit.</summary>
+''' <summary>Shift+F5 設定 behind the supervisor password; the staff number kept on exit.</summary>
 Public Class SettingsTests
 
     Public Sub New()

@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Job 1: the start, the screen definition and the processing type.</summary>
+''' <summary>The start, the screen definition and the processing type.</summary>
 Public Class StartTests
 
     Private ReadOnly mstrFile As String = Path.Combine(Application.StartupPath, "INI", "SK5101_新ｱｲﾃﾑ別ﾍﾞｽﾄ品番.xml")
