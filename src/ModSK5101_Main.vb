@@ -63,7 +63,7 @@ Public Module ModSK5101_Main
     Public gintIni会社, gintIni店舗, gintIni端末 As Integer
     Public gstrIni名称, gstrIni端末名称 As String
     Public glngIni担当者 As Long
-    Public gintInt複数起動 As Integer
+    Public gintIni複数起動 As Integer
     Public gstrIniオラクル As String
     Public gstrIniCSV_READ_PATH, gstrIniCSV_READ_PATHLast As String
     Public gintIniCSV_READ_Last As Integer

@@ -174,7 +174,7 @@ Partial Public Class mFrmSK5101
         Dim WdtbMain As DataTable    'メインレイアウト
         Dim rowData As DataRow
         Dim i As Integer
-        Dim mAX数 As Integer
+        Dim intMax数 As Integer
 
         With gFrmプリント範囲
             ' There are 17 progress steps, numbered 1 to 17 below. A step added here needs this
@@ -377,10 +377,10 @@ Partial Public Class mFrmSK5101
                 ' still work after the swap.
                 gdtbMain.Clear()
                 gdtbMain = WdtbMain
-                mAX数 = gdtbMain.Rows.Count - 1
+                intMax数 = gdtbMain.Rows.Count - 1
                 ' Ranks are position plus one, so equal values still get distinct ranks, split by
                 ' MAKER and then HINBAN. For example, three rows get ranks 1, 2 and 3.
-                For i = 0 To mAX数
+                For i = 0 To intMax数
                     rowData = gdtbMain.Rows(i)
                     rowData("W_LANK") = i + 1
                 Next
@@ -410,8 +410,8 @@ Partial Public Class mFrmSK5101
                 End With
                 gdtbMain.Clear()
                 gdtbMain = WdtbMain
-                mAX数 = gdtbMain.Rows.Count - 1
-                For i = 0 To mAX数
+                intMax数 = gdtbMain.Rows.Count - 1
+                For i = 0 To intMax数
                     rowData = gdtbMain.Rows(i)
                     rowData("T_LANK") = i + 1
                 Next

@@ -160,7 +160,7 @@ Partial Public Class mFrmSK5101
     ''' only when both succeed.
     ''' </summary>
     Private Function FncTANAKAN_Data_Set() As Boolean
-        Dim pblnRetUnKnown As Boolean = True
+        Dim pblnRet As Boolean = True
         Dim pstrSQL_Where As String
         Dim pobjTANAKAN_SUB As clsTANAKAN_SUB.mclsTANAKAN_SUB
 
@@ -213,24 +213,24 @@ Partial Public Class mFrmSK5101
                     .mintTENPO = gintIni店舗
                     .mintTNMTNO = gintIni端末
 
-                    pblnRetUnKnown = .fncTANAKAN_集計明細_SET(pstrSQL_Where, True)
+                    pblnRet = .fncTANAKAN_集計明細_SET(pstrSQL_Where, True)
                 End With
 
                 pobjTANAKAN_SUB = Nothing
 
-                If pblnRetUnKnown = True Then
+                If pblnRet = True Then
                     '棚卸原票のデータが取得されたとき
                     gdtbWORK = .gudtOutTable_1
 
                 End If
             Else
-                pblnRetUnKnown = False
+                pblnRet = False
 
             End If
 
         End With
 
-        FncTANAKAN_Data_Set = pblnRetUnKnown
+        FncTANAKAN_Data_Set = pblnRet
 
     End Function
 
@@ -239,7 +239,7 @@ Partial Public Class mFrmSK5101
     ''' True but merges nothing, so only a cancel reports False.
     ''' </summary>
     Private Function Fnc部門在庫_Get() As Boolean
-        Dim pblnRetUnKnown As Boolean = True
+        Dim pblnRet As Boolean = True
 
         With gFrm集計明細
             .subPara_new()
@@ -293,11 +293,11 @@ Partial Public Class mFrmSK5101
                     Call subdtbData_To_dtbMain_Syori(1)
                 End If
             Else
-                pblnRetUnKnown = False
+                pblnRet = False
             End If
         End With
 
-        Fnc部門在庫_Get = pblnRetUnKnown
+        Fnc部門在庫_Get = pblnRet
 
     End Function
 
@@ -306,7 +306,7 @@ Partial Public Class mFrmSK5101
     ''' cancel and empty-result rules as the stock load.
     ''' </summary>
     Private Function Fnc部門仕入売上_Get() As Boolean
-        Dim pblnRetUnKnown As Boolean = True
+        Dim pblnRet As Boolean = True
 
         With gFrm集計明細
             .subPara_new()
@@ -355,11 +355,11 @@ Partial Public Class mFrmSK5101
                     Call subdtbData_To_dtbMain_Syori(2)
                 End If
             Else
-                pblnRetUnKnown = False
+                pblnRet = False
             End If
         End With
 
-        Fnc部門仕入売上_Get = pblnRetUnKnown
+        Fnc部門仕入売上_Get = pblnRet
 
     End Function
 
@@ -369,7 +369,7 @@ Partial Public Class mFrmSK5101
     ''' the slot never lands on 1, 2, 8 or 9, which the other loads use.
     ''' </summary>
     Private Function Fnc週売上_Get(ByVal intWeek As Integer, ByVal blnHoliday As Boolean) As Boolean
-        Dim pblnRetUnKnown As Boolean = True
+        Dim pblnRet As Boolean = True
         Dim pdatWork As Date
         Dim pintWork As Integer
 
@@ -426,11 +426,11 @@ Partial Public Class mFrmSK5101
                     End If
                 End If
             Else
-                pblnRetUnKnown = False
+                pblnRet = False
             End If
         End With
 
-        Fnc週売上_Get = pblnRetUnKnown
+        Fnc週売上_Get = pblnRet
 
     End Function
 
@@ -439,7 +439,7 @@ Partial Public Class mFrmSK5101
     ''' end date.
     ''' </summary>
     Private Function Fnc総仕入売上() As Boolean
-        Dim pblnRetUnKnown As Boolean = True
+        Dim pblnRet As Boolean = True
 
         With gFrm集計明細
             .subPara_new()
@@ -478,11 +478,11 @@ Partial Public Class mFrmSK5101
                     Call subdtbData_To_dtbMain_Syori(9)
                 End If
             Else
-                pblnRetUnKnown = False
+                pblnRet = False
             End If
         End With
 
-        Fnc総仕入売上 = pblnRetUnKnown
+        Fnc総仕入売上 = pblnRet
 
     End Function
 
@@ -491,7 +491,7 @@ Partial Public Class mFrmSK5101
     ''' and drops rows ranked above gintLANK. Always returns True.
     ''' </summary>
     Private Function FncdtbMAIN_Syori() As Boolean
-        Dim pblnRetUnKnown As Boolean = True
+        Dim pblnRet As Boolean = True
         Dim i As Integer
         Dim pdtb As DataTable
         Dim pintBumon_Work As Integer
@@ -571,7 +571,7 @@ Partial Public Class mFrmSK5101
             End If
         Next
 
-        FncdtbMAIN_Syori = pblnRetUnKnown
+        FncdtbMAIN_Syori = pblnRet
 
     End Function
 
@@ -724,7 +724,7 @@ Partial Public Class mFrmSK5101
 
     Private Sub sub表示実行()
 
-        Dim pblnRetUnKnown As Boolean
+        Dim pblnRet As Boolean
         Dim plngF_Qty As Long = 0
 
 

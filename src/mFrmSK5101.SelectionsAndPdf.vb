@@ -16,7 +16,7 @@ Partial Public Class mFrmSK5101
     ''' a count of 2.
     ''' </summary>
     Private Sub sub仕入先_範囲_To_集計()
-        Dim intKAI_Max As Integer = gFrmプリント範囲.gFrm仕入選択.mintSiire_Max
+        Dim intSiire_Max As Integer = gFrmプリント範囲.gFrm仕入選択.mintSiire_Max
         With gFrm集計明細
 
             Dim intSiire As Integer = -1
@@ -31,7 +31,7 @@ Partial Public Class mFrmSK5101
 
             Dim intCnt As Integer
             ' mintSiire_Max is treated as a count, so only rows 0 to Max-1 are read.
-            For intCnt = 0 To intKAI_Max - 1
+            For intCnt = 0 To intSiire_Max - 1
                 If gFrmプリント範囲.gFrm仕入選択.mudtSiire_SET(intCnt).blnSEL = True Then
                     intSiire = intSiire + 1
                     ' After each hit the count is one more than the last index, so it always
@@ -49,7 +49,7 @@ Partial Public Class mFrmSK5101
     ''' Same steps as the supplier version, for makers, using flag slot 8.
     ''' </summary>
     Private Sub subメーカー_範囲_To_集計()
-        Dim intKAI_Max As Integer = gFrmプリント範囲.gFrmメーカー選択.mintmaker_Max
+        Dim intMaker_Max As Integer = gFrmプリント範囲.gFrmメーカー選択.mintmaker_Max
         With gFrm集計明細
 
             Dim intMaker As Integer = -1
@@ -59,7 +59,7 @@ Partial Public Class mFrmSK5101
             .mblnMakerFree = True
 
             Dim intCnt As Integer
-            For intCnt = 0 To intKAI_Max - 1
+            For intCnt = 0 To intMaker_Max - 1
                 If gFrmプリント範囲.gFrmメーカー選択.mudtmaker_SET(intCnt).blnSEL = True Then
                     intMaker = intMaker + 1
                     .mintMAKER_Free_MAX = intMaker + 1
@@ -74,7 +74,7 @@ Partial Public Class mFrmSK5101
     ''' Same steps as the supplier version, for seasons, using flag slot 29.
     ''' </summary>
     Private Sub sub季節_範囲_To_集計()
-        Dim intKAI_Max As Integer = gFrmプリント範囲.gFrm季節選択.mintKisetu_Max
+        Dim intKisetu_Max As Integer = gFrmプリント範囲.gFrm季節選択.mintKisetu_Max
         With gFrm集計明細
 
             Dim intKisetu As Integer = -1
@@ -84,7 +84,7 @@ Partial Public Class mFrmSK5101
             .mblnKisetuFree = True
 
             Dim intCnt As Integer
-            For intCnt = 0 To intKAI_Max - 1
+            For intCnt = 0 To intKisetu_Max - 1
                 If gFrmプリント範囲.gFrm季節選択.mudtKISETU_SET(intCnt).blnSEL = True Then
                     intKisetu = intKisetu + 1
                     .mintKISETU_Free_MAX = intKisetu + 1

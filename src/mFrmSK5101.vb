@@ -132,7 +132,6 @@ Partial Public Class mFrmSK5101
     End Sub
 
     Private Sub mFrmSK5101_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim Win_rtn As Boolean
         '開始処理------------------------------------------------------------------
 
         gstrVER = "Ver " & Me.ProductVersion
@@ -211,7 +210,7 @@ Partial Public Class mFrmSK5101
         gintIni端末 = gobjCommDB.Xml初期設定.Xml端末
         gstrIni端末名称 = gobjCommDB.Xml初期設定.Xml端末名称
         glngIni担当者 = gobjCommDB.Xml初期設定.Xml担当者
-        gintInt複数起動 = gobjCommDB.Xml初期設定.Xml複数起動
+        gintIni複数起動 = gobjCommDB.Xml初期設定.Xml複数起動
         gstrIniオラクル = gobjCommDB.Xml初期設定.Xmlオラクル
         gstrIniCSV_READ_PATH = gobjCommDB.Xml初期設定.XmlCSV_READ_PATH
         gstrIniCSV_READ_PATHLast = gobjCommDB.Xml初期設定.XmlCSV_READ_PATHLast
@@ -254,7 +253,7 @@ Partial Public Class mFrmSK5101
         ' 会社、期首、締日を設定
         gobjSystm.subシステム_Clear_All()
         gobjSystm.mudtSYSTM(0).mintKAISYA = gintIni会社
-        Win_rtn = gobjSystm.fncシステム_get()
+        gobjSystm.fncシステム_get()
         gint期首 = gobjSystm.mudtSYSTM(0).mintHAJIME
         gint締日 = gobjSystm.mudtSYSTM(0).mintSIME
 
