@@ -186,7 +186,7 @@ Public Class RptSK5101_Out
             Fields("U_ROSUR").Value = ""
         Else
             ' U_UNEBIK as a share of U_UKEI. 50 against 1000 prints "5.00%".
-            Fields("U_ROSUR").Value = Format(((CInt(Row_M("U_UNEBIK")) / CInt(Row_M("U_UKEI")))), "#0.00%")
+            Fields("U_ROSUR").Value = Format(CInt(Row_M("U_UNEBIK")) / CInt(Row_M("U_UKEI")), "#0.00%")
         End If
         Fields("Z_KOSU").Value = Format(CInt(Row_M("Z_KOSU")), "#,##0")
         Fields("Z0_KOSU").Value = Format(CInt(Row_M("Z0_KOSU")), "#,##0")

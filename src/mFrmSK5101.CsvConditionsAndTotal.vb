@@ -1,6 +1,5 @@
 Option Explicit On
 Imports System.Data.OracleClient
-Imports ActiveReports
 Imports SK5101.ModSK5101_Main
 Imports SK5101.ModSK5101_Sub
 

@@ -1,7 +1,6 @@
 Option Strict On
 Option Explicit On
 
-Imports rptData
 Imports DataDynamics.ActiveReports
 Imports DataDynamics.ActiveReports.Extensibility
 Imports DataDynamics.ActiveReports.Export.Pdf
