@@ -29,7 +29,7 @@ Public Class RptSK5101_Out
     ''' added to gdtbMain after construction are never fetched. FetchData and the progress bar both
     ''' rely on this count.
     ''' </summary>
-    Dim mintDitailMax As Integer = gdtbMain.Rows.Count
+    Dim mintDetailMax As Integer = gdtbMain.Rows.Count
     Dim mintMaxPage As Integer
     Dim mintPage As Integer
     Dim mbln1LinePrint As Boolean
@@ -129,14 +129,14 @@ Public Class RptSK5101_Out
 
         ' Slot 0 of the progress bar receives the total row count. FetchData advances slot 1
         ' toward it.
-        gcntFP.mcntFPintPbar(0) = mintDitailMax
+        gcntFP.mcntFPintPbar(0) = mintDetailMax
     End Sub
     ''' <summary>
     ''' Called once per record. It sets EOF = False after filling a row, and EOF = True once mintI
     ''' passes the last row, which happens on the first call when gdtbMain is empty.
     ''' </summary>
     Private Sub RptSK5101_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
-        If mintI > (mintDitailMax - 1) Then
+        If mintI > (mintDetailMax - 1) Then
             eArgs.EOF = True  ' No more records after this code executes.
             Exit Sub
         End If
